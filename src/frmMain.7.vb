@@ -18,6 +18,46 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Dial N loads month N's detail of the current view, as GaugeControl1_Click does for January.
+    ''' </summary>
+    Private Sub GaugeControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GaugeControl2.Click, GaugeControl3.Click, GaugeControl4.Click, GaugeControl5.Click, GaugeControl6.Click, GaugeControl7.Click, GaugeControl8.Click, GaugeControl9.Click, GaugeControl10.Click, GaugeControl11.Click, GaugeControl12.Click
+        Dim Mese As Short = CShort(Mid(sender.Name, Len("GaugeControl") + 1))
+        Select Case TipoStatistica
+            Case 1
+                Carica_Grafici_Accessi(Mese)
+            Case 2
+                FatturatoIncassato(Mese)
+            Case 3
+                Carica_Lista_Corsi(Mese)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Statistiche > Accessi, Economico > Incassato and Corsi > Riempimento pick the view that
+    ''' cmbAnno_SelectedValueChanged runs, show the year box, the month labels and, for Riempimento,
+    ''' the area box, then load the view for the year shown.
+    ''' </summary>
+    Private Sub Statistica_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AccessiToolStripMenuItem.Click, IncassatoToolStripMenuItem.Click, RiempimentoToolStripMenuItem.Click
+        If sender Is AccessiToolStripMenuItem Then
+            TipoStatistica = 1
+        ElseIf sender Is IncassatoToolStripMenuItem Then
+            TipoStatistica = 2
+        Else
+            TipoStatistica = 3
+        End If
+        cmbAnno.Visible = True
+        CmbAree.Visible = (TipoStatistica = 3)
+        For Each Controllo As Control In Me.Controls
+            If Controllo.Name.StartsWith("lbl") Then Controllo.Visible = True
+        Next
+        cmbAnno_SelectedValueChanged(sender, e)
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
     ''' Fills the weekday chart and the time-band chart for the given month of the year selected in
     ''' cmbAnno. Both charts are built in the shared wTmp_Scamper table, so the steps must run in
     ''' this order.

@@ -83,7 +83,7 @@ Partial Class frmMain
         Me.LblTitolo = New System.Windows.Forms.Label With {.Name = "LblTitolo", .Location = New System.Drawing.Point(10, 30), .AutoSize = True, .Font = New System.Drawing.Font("Arial", 14, System.Drawing.FontStyle.Bold)}
         Me.cmbAnno = New System.Windows.Forms.ComboBox With {.Name = "cmbAnno", .DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, .Location = New System.Drawing.Point(400, 32)}
         Me.CmbAree = New System.Windows.Forms.ComboBox With {.Name = "CmbAree", .DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, .Location = New System.Drawing.Point(530, 32), .Width = 250}
-        Me.DataGridView1 = New System.Windows.Forms.DataGridView With {.Name = "DataGridView1", .Bounds = New System.Drawing.Rectangle(660, 60, 600, 680), .ReadOnly = True, .AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill}
+        Me.DataGridView1 = New System.Windows.Forms.DataGridView With {.Name = "DataGridView1", .Bounds = New System.Drawing.Rectangle(660, 60, 600, 680), .ReadOnly = True, .AllowUserToAddRows = False, .AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill}
         Me.ChartControl2 = NuovoGrafico("ChartControl2", 60)
         Me.ChartControl1 = NuovoGrafico("ChartControl1", 410)
         Me.GaugeControl1 = NuovoGauge(Me.Gauge1, Me.lblGen, "lblGen", 1)
@@ -108,7 +108,7 @@ Partial Class frmMain
     ' Month N's dial in row (N - 1) \ 4 and column (N - 1) Mod 4: one scale with three ranges and
     ' one label, its month label below it.
     Private Function NuovoGauge(ByRef Gauge As DevExpress.XtraGauges.Win.Gauges.Circular.CircularGauge, ByRef Etichetta As System.Windows.Forms.Label, ByVal NomeEtichetta As String, ByVal Mese As Integer) As DevExpress.XtraGauges.Win.GaugeControl
-        Dim Controllo As New DevExpress.XtraGauges.Win.GaugeControl With {.Name = "GaugeControl" & Mese, .Bounds = New System.Drawing.Rectangle(10 + ((Mese - 1) Mod 4) * 160, 60 + ((Mese - 1) \ 4) * 230, 150, 190)}
+        Dim Controllo As New DevExpress.XtraGauges.Win.GaugeControl With {.Name = "GaugeControl" & Mese, .Bounds = New System.Drawing.Rectangle(10 + ((Mese - 1) Mod 4) * 160, 60 + ((Mese - 1) \ 4) * 230, 150, 160)}
         Dim Scala As New DevExpress.XtraGauges.Win.Gauges.Circular.ArcScaleComponent
         For i As Integer = 1 To 3
             Scala.Ranges.Add(New DevExpress.XtraGauges.Win.Gauges.Circular.ArcScaleRange)

@@ -220,41 +220,17 @@ Class Client
     Shared Function ReadValue(r As BinaryReader) As Object
         Dim t = r.ReadByte()
         Select Case t
-            Case &HE7, &HA7 ' NVARCHAR, BIGVARCHR
-                Dim max = r.ReadUInt16()
-                r.ReadBytes(5)
-                Dim data As Byte()
-                If max = &HFFFF Then ' PLP
-                    If r.ReadUInt64() = ULong.MaxValue Then Return DBNull.Value
-                    Dim ms As New MemoryStream
-                    Do
-                        Dim n = r.ReadInt32()
-                        If n = 0 Then Exit Do
-                        ms.Write(r.ReadBytes(n), 0, n)
-                    Loop
-                    data = ms.ToArray()
-                Else
-                    Dim n = r.ReadUInt16()
-                    If n = &HFFFF Then Return DBNull.Value
-                    data = r.ReadBytes(n)
-                End If
-                Return If(t = &HE7, Encoding.Unicode.GetString(data), Encoding.Latin1.GetString(data))
-            Case &H63 ' NTEXT
-                r.ReadInt32() : r.ReadBytes(5)
-                Dim n = r.ReadInt32()
-                If n < 0 Then Return DBNull.Value
+            Case &HE7 ' NVARCHAR
+                r.ReadUInt16() : r.ReadBytes(5)
+                Dim n = r.ReadUInt16()
+                If n = &HFFFF Then Return DBNull.Value
                 Return Encoding.Unicode.GetString(r.ReadBytes(n))
-            Case &H26, &H6D, &H68, &H6F ' INTN, FLTN, BITN, DATETIMN
+            Case &H26, &H6F ' INTN, DATETIMN
                 r.ReadByte()
                 Dim n = r.ReadByte()
                 If n = 0 Then Return DBNull.Value
                 Dim b = r.ReadBytes(n)
-                If t = &H68 Then Return b(0) <> 0
-                If t = &H6D Then Return If(n = 4, CDbl(BitConverter.ToSingle(b, 0)), BitConverter.ToDouble(b, 0))
-                If t = &H6F Then
-                    If n = 4 Then Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(b, 0)).AddMinutes(BitConverter.ToUInt16(b, 2))
-                    Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b, 0)).AddTicks(CLng(BitConverter.ToUInt32(b, 4) * 100000.0 / 3))
-                End If
+                If t = &H6F Then Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b, 0)).AddTicks(CLng(BitConverter.ToUInt32(b, 4) * 100000.0 / 3))
                 Select Case n
                     Case 1 : Return CShort(b(0))
                     Case 2 : Return BitConverter.ToInt16(b, 0)
@@ -302,7 +278,7 @@ Class Client
         Send(w)
     End Sub
 
-    ' Column kinds: 0 int, 1 bigint, 2 float, 3 decimal, 4 datetime, 5 bit, 6 nvarchar
+    ' Column kinds: 0 int, 1 bigint, 2 float, 3 decimal, 4 datetime, 6 nvarchar
     ' Writes COLMETADATA and the ROW tokens; returns the row count.
     Function WriteResult(w As BinaryWriter, r As NpgsqlDataReader, sql As String) As Integer
         Dim n = r.FieldCount
@@ -311,7 +287,7 @@ Class Client
             Dim t = r.GetFieldType(i)
             kind(i) = If(t Is GetType(Short) OrElse t Is GetType(Integer), 0, If(t Is GetType(Long), 1,
                 If(t Is GetType(Double) OrElse t Is GetType(Single), 2, If(t Is GetType(Decimal), 3,
-                If(t Is GetType(DateTime), 4, If(t Is GetType(Boolean), 5, 6))))))
+                If(t Is GetType(DateTime), 4, 6)))))
         Next
         Dim rows As New List(Of Object())
         While r.Read()
@@ -332,7 +308,6 @@ Class Client
                 Case 2 : w.Write(New Byte() {&H6D, 8})
                 Case 3 : w.Write(New Byte() {&H6A, 17, 38, CByte(scale(i))})
                 Case 4 : w.Write(New Byte() {&H6F, 8})
-                Case 5 : w.Write(New Byte() {&H68, 1})
                 Case Else : w.Write(CByte(&HE7)) : w.Write(CUShort(8000)) : w.Write(Collation)
             End Select
             BVar(w, ColumnName(r.GetName(i), sql))
@@ -363,7 +338,6 @@ Class Client
                         Dim ticks = CLng(Math.Round(d.TimeOfDay.Ticks * 3 / 100000.0))
                         If ticks >= 25920000 Then days += 1 : ticks = 0
                         w.Write(CByte(8)) : w.Write(days) : w.Write(CUInt(ticks))
-                    Case 5 : w.Write(CByte(1)) : w.Write(CByte(If(CBool(x), 1, 0)))
                     Case Else
                         Dim s = Convert.ToString(x, CultureInfo.InvariantCulture)
                         If s.Length > 4000 Then s = s.Substring(0, 4000)

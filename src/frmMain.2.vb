@@ -500,7 +500,9 @@ Partial Public Class frmMain
 
             Call Carica_Lista_Corsi(1)
 
-        Catch ex As ApplicationException
+        Catch ex As Exception
+            If dtRDem IsNot Nothing Then dtRDem.Close()
+            Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Errore")
         End Try
     End Sub

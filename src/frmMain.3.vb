@@ -190,7 +190,7 @@ Partial Public Class frmMain
         sqlTxt = sqlTxt & NomeChiave
         ' The type check limits the drop to a view, so a table with the same name is left alone.
         sqlTxt = sqlTxt & "') and sysstat & 0xf = 2) " & vbCrLf
-        sqlTxt = sqlTxt & "drop view " & NomeUtente & "_" & NomeView
+        sqlTxt = sqlTxt & "drop view " & NomeChiave
 
         'cancello la eventuale view se è stata già creata senza andare in errore    
         comm.CommandText = sqlTxt

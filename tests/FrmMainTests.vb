@@ -69,6 +69,20 @@ Public Class FrmMainTests
         Return String.Join(";", Tabella.Rows.Cast(Of DataRow).Select(Function(Riga) Riga(0) & "=" & Riga(1)))
     End Function
 
+    ' Runs Azione, closes the message box it shows and returns the box's title.
+    Private Function Messaggio(ByVal Azione As Action) As String
+        Dim Titolo As String = Nothing
+        Using Orologio As New Timer With {.Interval = 100}
+            AddHandler Orologio.Tick, Sub()
+                                          Dim Box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(Aperto) Aperto IsNot Form)
+                                          If Box IsNot Nothing Then Titolo = Box.Text : Box.Close()
+                                      End Sub
+            Orologio.Start()
+            Azione()
+        End Using
+        Return Titolo
+    End Function
+
     Private Sub Clicca(ByVal Controllo As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Controllo, {EventArgs.Empty})
     End Sub
@@ -168,6 +182,13 @@ Public Class FrmMainTests
         Assert.AreEqual("Gennaio: " & Format(25 / (2 * Posti), "0.00%"), Form.lblGen.Text)
         Assert.AreEqual("Febbraio: 0,00%", Form.lblFeb.Text)
         Assert.AreEqual("Nuoto libero=" & Format(1500 / Posti, "0.00") & ";Acquagym=" & Format(1000 / Posti, "0.00"), Righe(Form.DataGridView1.DataSource))
+
+        ' With no area to choose, the view shows its error and takes the wait cursor off.
+        Esegui("DELETE FROM Anagrafica_Aree")
+        Form.Dispose()
+        Apri()
+        Assert.AreEqual("Errore", Messaggio(AddressOf Form.RiempimentoToolStripMenuItem.PerformClick))
+        Assert.AreEqual(Cursors.Default, Form.Cursor)
     End Sub
 
     <Test> Public Sub Dial3_ShowsMarchInEachView()

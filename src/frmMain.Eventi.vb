@@ -150,7 +150,7 @@ Partial Public Class frmMain
         SqlListino.Dispose()
 
         Me.ChartControl2.DataSource = Ds.Tables(0)
-        CType(ChartControl2.Titles(0), DevExpress.XtraCharts.Title).Text = "Settimana: " & Descrizione
+        ChartControl2.Titles(0).Text = "Settimana: " & Descrizione
 
         'PROSSIMO GRAFICO
 
@@ -204,7 +204,7 @@ Partial Public Class frmMain
         SqlListino.Dispose()
 
         Me.ChartControl1.DataSource = Ds1.Tables(0)
-        CType(ChartControl1.Titles(0), DevExpress.XtraCharts.Title).Text = "Fasce orarie: " & Descrizione
+        ChartControl1.Titles(0).Text = "Fasce orarie: " & Descrizione
 
         Me.Cursor = Cursors.Default
     End Sub

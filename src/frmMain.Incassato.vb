@@ -182,7 +182,7 @@ Partial Public Class frmMain
         SqlListino.Fill(Ds)
 
         Me.ChartControl2.DataSource = Ds.Tables(0)
-        CType(ChartControl2.Titles(0), DevExpress.XtraCharts.Title).Text = "Settimana: " & Mesi(Mese - 1)
+        ChartControl2.Titles(0).Text = "Settimana: " & Mesi(Mese - 1)
 
         Me.Cursor = Cursors.Default
     End Sub

@@ -68,13 +68,11 @@ Partial Public Class frmMain
         Dim i_Sql, Descrizione_Fascia As String
         Dim SqlListino As SqlDataAdapter = New SqlDataAdapter
         Dim SqlQuery As SqlCommand = New SqlCommand
-        Dim SqlQuery1 As SqlCommand = New SqlCommand
         Dim cProg_ As Int64
         Dim SqlQrst_ As SqlDataReader
         Dim Ds As DataSet = New DataSet
         Dim Ds1 As DataSet = New DataSet
         Dim Dt_Inizio, Dt_Fine As Date
-        Dim Romp As Int64
         Me.Cursor = Cursors.WaitCursor
 
         ' Throws if the combo text is not a whole number.
@@ -110,13 +108,11 @@ Partial Public Class frmMain
 
         SqlQuery.Connection = dbConnection
         SqlQuery.CommandType = CommandType.Text
-        SqlQuery1.Connection = dbConnection
-        SqlQuery1.CommandType = CommandType.Text
 
         ' Clears rows left by an earlier run so they are not charted with this month's data.
         i_Sql = "DELETE FROM wTmp_Scamper "
         SqlQuery.CommandText = i_Sql
-        Romp = SqlQuery.ExecuteNonQuery
+        SqlQuery.ExecuteNonQuery()
 
         i_Sql = "INSERT INTO wTmp_Scamper_SQL (WDay, Uti1) " & _
                 "SELECT Datepart(WeekDay,Data_Presenza) AS GSett, " & _
@@ -126,7 +122,7 @@ Partial Public Class frmMain
                 " GROUP BY Datepart(WeekDay,Data_Presenza) " & _
                 " ORDER BY Datepart(WeekDay,Data_Presenza) "
         SqlQuery.CommandText = i_Sql
-        Romp = SqlQuery.ExecuteNonQuery
+        SqlQuery.ExecuteNonQuery()
 
         ' With DATEFIRST 7, SQL Server numbers Sunday as 1. This moves the week to Monday = 1
         ' through Sunday = 7, so 1 becomes 7 and 2 becomes 1.
@@ -134,7 +130,7 @@ Partial Public Class frmMain
                 " SET wTmp_Scamper.WDay=CASE WHEN WDay=1 THEN 7 ELSE WDay-1 END " & _
                 " FROM wTmp_Scamper"
         SqlQuery.CommandText = i_Sql
-        Romp = SqlQuery.ExecuteNonQuery
+        SqlQuery.ExecuteNonQuery()
 
         ' Weekdays with no attendance have no row, so they are missing from the chart, not shown
         ' as zero.
@@ -156,7 +152,7 @@ Partial Public Class frmMain
 
         i_Sql = "DELETE FROM wTmp_Scamper "
         SqlQuery.CommandText = i_Sql
-        Romp = SqlQuery.ExecuteNonQuery
+        SqlQuery.ExecuteNonQuery()
 
         i_Sql = "SELECT Cd_Fascia, Descrizione, Da_Ore, A_Ore " & _
                 " FROM Anagrafica_Fasce_Orarie"
@@ -182,7 +178,7 @@ Partial Public Class frmMain
                     " AND DatePart(Month, Data_Presenza) = " & Mese & _
                     " AND Ora_Presenza>=" & Ora_SqlG(Dt_Inizio) & " AND Ora_Presenza<=" & Ora_SqlG(Dt_Fine)
             SqlQuery.CommandText = i_Sql
-            Romp = SqlQuery.ExecuteNonQuery
+            SqlQuery.ExecuteNonQuery()
         End While
         SqlQrst_.Close()
 
@@ -190,7 +186,7 @@ Partial Public Class frmMain
                 " SET wTmp_Scamper.Uti3=Anagrafica_Fasce_Orarie.Descrizione " & _
                 " FROM wTmp_Scamper INNER JOIN Anagrafica_Fasce_Orarie ON wTmp_Scamper.Cd_FasciaO=Anagrafica_Fasce_Orarie.Cd_Fascia "
         SqlQuery.CommandText = i_Sql
-        Romp = SqlQuery.ExecuteNonQuery
+        SqlQuery.ExecuteNonQuery()
 
         i_Sql = "SELECT Uti3 AS Argomento, Uti1 AS Valore " & _
             " FROM wTmp_Scamper " & _

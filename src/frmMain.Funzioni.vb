@@ -171,16 +171,13 @@ Partial Public Class frmMain
         Dim sqlTxt As String
         Dim sqlTxt2 As String
         Dim comm As SqlCommand
-        Dim rows_affected As Long
         Dim NomeChiave As String
-        Dim rs As Object
 
         comm = New SqlCommand
 
         comm.Connection = dbConnection
         comm.CommandType = CommandType.Text
 
-        rs = ""
         'creo il nome della view
         NomeChiave = Trim(NomeUtente) & "_" & Trim(NomeView)
 
@@ -196,7 +193,7 @@ Partial Public Class frmMain
         comm.CommandText = sqlTxt
         ' CREATE VIEW fails if the name already exists, and it must be alone in its batch, so the
         ' drop runs as a separate command first.
-        rows_affected = comm.ExecuteNonQuery
+        comm.ExecuteNonQuery()
 
 
         'ricrea la view
@@ -207,10 +204,9 @@ Partial Public Class frmMain
         sqlTxt2 = sqlTxt2 & sql
 
         comm.CommandText = sqlTxt2
-        rows_affected = comm.ExecuteNonQuery
+        comm.ExecuteNonQuery()
 
-        rs = NomeChiave
-        CreaView = rs
+        CreaView = NomeChiave
 
     End Function
 

@@ -13,7 +13,6 @@ Partial Public Class frmMain
         Dim anno As Short
 
         myArgs = System.Environment.GetCommandLineArgs()
-        myArgs = System.Environment.GetCommandLineArgs()
 
         'acquisizione parametri iniziali
 
@@ -110,13 +109,10 @@ Partial Public Class frmMain
         Dim Mese As Short
         Dim NomeMese As String
         Dim UtiMese As Long
-        Dim longBuffer As Long
 
         Dim daViewMaxPresAzi As SqlDataAdapter = New SqlDataAdapter()
-        Dim daViewDataLog As SqlDataAdapter = New SqlDataAdapter()
 
         Dim cmdDTV As SqlCommand = New SqlCommand
-        Dim cmdDTV1 As SqlCommand = New SqlCommand
         Dim dsLog As DataSet = New DataSet
 
 
@@ -134,10 +130,6 @@ Partial Public Class frmMain
 
         cmdDTV.Connection = dbConnection
         cmdDTV.CommandType = Data.CommandType.Text
-
-
-        cmdDTV1.Connection = dbConnection
-        cmdDTV1.CommandType = Data.CommandType.Text
 
 
         SelectString = "SELECT Datepart(Month,Data_Presenza),  Count(ID_Presenza)  FROM Presenze  WHERE (DatePart(Year, Data_Presenza) = " & Anno & ")  GROUP BY Datepart(Month,Data_Presenza) "
@@ -271,18 +263,18 @@ Partial Public Class frmMain
         'carico tabella grafici a barre
         SelectString = "DELETE FROM wTmp_Scamper "
         cmdDTV.CommandText = SelectString
-        longBuffer = cmdDTV.ExecuteNonQuery
+        cmdDTV.ExecuteNonQuery()
 
         SelectString = "INSERT INTO wTmp_Scamper_SQL (WDay, Uti1) SELECT Datepart(WeekDay,Data_Presenza) AS GSett,  Count(ID_Presenza) AS Presenze  FROM Presenze  WHERE (DatePart(Year, Data_Presenza) = " & Anno & ")  GROUP BY Datepart(WeekDay,Data_Presenza)  ORDER BY Datepart(WeekDay,Data_Presenza) "
         cmdDTV.CommandText = SelectString
-        longBuffer = cmdDTV.ExecuteNonQuery
+        cmdDTV.ExecuteNonQuery()
 
         ' With SQL Server's default DATEFIRST of 7, Sunday is 1. This shifts to Monday 1 through
         ' Sunday 7, the same numbering used for gSett in VisualizzaDati_Corsi, so ORDER BY WDay
         ' lists Monday first.
         SelectString = "UPDATE wTmp_Scamper  SET wTmp_Scamper.WDay=CASE WHEN WDay=1 THEN 7 ELSE WDay-1 END  FROM wTmp_Scamper"
         cmdDTV.CommandText = SelectString
-        longBuffer = cmdDTV.ExecuteNonQuery
+        cmdDTV.ExecuteNonQuery()
 
 
         SelectString = "SELECT wCab_Settimana.GiornoSet AS Argomento, Uti1 AS Valore  FROM wTmp_Scamper INNER JOIN wCab_Settimana ON wTmp_Scamper.WDay = wCab_Settimana.ID  ORDER BY WDay "
@@ -313,11 +305,8 @@ Partial Public Class frmMain
         Dim Utilizzo As Long
 
         Dim daViewMaxPresAzi As SqlDataAdapter = New SqlDataAdapter()
-        Dim daViewDataLog As SqlDataAdapter = New SqlDataAdapter()
 
         Dim cmdDTV As SqlCommand = New SqlCommand
-        Dim cmdDTV1 As SqlCommand = New SqlCommand
-        Dim dsLog As DataSet = New DataSet
 
         Dim cCorso As String
         Dim SelectString As String
@@ -328,8 +317,6 @@ Partial Public Class frmMain
         Dim DAl As Date
         Dim AChe As Date
 
-        Dim longBuffer As Long
-
         Try
             Cursor = Cursors.WaitCursor
 
@@ -339,8 +326,6 @@ Partial Public Class frmMain
 
             cmdDTV.Connection = dbConnection
             cmdDTV.CommandType = Data.CommandType.Text
-            cmdDTV1.Connection = dbConnection1
-            cmdDTV1.CommandType = Data.CommandType.Text
 
             Anno = CInt(CmbAnno.Text)
 
@@ -359,12 +344,12 @@ Partial Public Class frmMain
             'pulisco tabella corsi
             SelectString = "DELETE FROM wTmp_AnalisiGMX"
             cmdDTV.CommandText = SelectString
-            longBuffer = cmdDTV.ExecuteNonQuery
+            cmdDTV.ExecuteNonQuery()
 
             'pulisco tabella scamper
             SelectString = "DELETE FROM wTmp_Scamper"
             cmdDTV.CommandText = SelectString
-            longBuffer = cmdDTV.ExecuteNonQuery
+            cmdDTV.ExecuteNonQuery()
 
             ' The parameter is added once, before the loop, and stays on cmdDTV while CommandText
             ' changes. Every later statement on this command can use @Codice_Area. Adding it
@@ -396,14 +381,14 @@ Partial Public Class frmMain
                         " AND Anagrafica_Corsi.Codice_Area=@Codice_Area"
 
                 cmdDTV.CommandText = SelectString
-                longBuffer = cmdDTV.ExecuteNonQuery
+                cmdDTV.ExecuteNonQuery()
                 AChe = DateAdd("d", 1, AChe)
             Loop
 
             'aggiorno la tabella dei max clienti con raggruppamento per mese e tipo prodotto
             SelectString = "INSERT INTO wTmp_AnalisiGMX_SQL (GX, Codice_Corso, DescrAttivita, MaxClienti, Mese)  SELECT 0, Codice_Corso, DescrAttivita, Sum(MaxClienti), Mese  FROM wTmp_AnalisiGMX  GROUP BY Codice_Corso, DescrAttivita, Mese "
             cmdDTV.CommandText = SelectString
-            longBuffer = cmdDTV.ExecuteNonQuery
+            cmdDTV.ExecuteNonQuery()
 
 
             'carico tabella scamper con utilizzo per tipoprodotto
@@ -416,12 +401,12 @@ Partial Public Class frmMain
                 " GROUP BY Presenze_Strutture.Codice_Struttura, Datepart(Month,Data_Presenza) "
 
             cmdDTV.CommandText = SelectString
-            longBuffer = cmdDTV.ExecuteNonQuery
+            cmdDTV.ExecuteNonQuery()
 
 
             SelectString = "UPDATE wTmp_AnalisiGMX  SET Presenze_Clienti_Corsi=wTmp_Scamper.Uti1  FROM wTmp_AnalisiGMX INNER JOIN wTmp_Scamper ON wTmp_AnalisiGMX.Codice_Corso=wTmp_Scamper.Codice_Consulente AND wTmp_AnalisiGMX.Mese=wTmp_Scamper.Tipo  WHERE wTmp_AnalisiGMX.GX=0"
             cmdDTV.CommandText = SelectString
-            longBuffer = cmdDTV.ExecuteNonQuery
+            cmdDTV.ExecuteNonQuery()
 
 
             'carico i dati definitivi da grafici
@@ -527,16 +512,12 @@ Partial Public Class frmMain
     ''' part carries meaning. Nothing gives the unquoted keyword Null. "HH" is 24-hour.
     ''' </summary>
     Function Ora_SqlG(ByVal Orario)
-        Dim DatOra
-
         If IsNothing(Orario) Then
             Ora_SqlG = "Null"
             Exit Function
         End If
 
-        DatOra = "'1900-1-1 " & Format(Orario, "HH") & ":" & Format(Orario, "mm") & ":" & Format(Orario, "ss") & "'"
-
-        Ora_SqlG = DatOra
+        Ora_SqlG = "'1900-1-1 " & Format(Orario, "HH") & ":" & Format(Orario, "mm") & ":" & Format(Orario, "ss") & "'"
 
         Exit Function
     End Function
@@ -546,16 +527,12 @@ Partial Public Class frmMain
     ''' server's language settings. Nothing gives the unquoted keyword Null.
     ''' </summary>
     Function Data_SqlQ(ByVal Dat)
-        Dim DatOra
-
         If IsNothing(Dat) Then
             Data_SqlQ = "Null"
             Exit Function
         End If
 
-        DatOra = "{d '" & Format(Dat, "yyyy") & "-" & Format(Dat, "MM") & "-" & Format(Dat, "dd") & "'}"
-
-        Data_SqlQ = DatOra
+        Data_SqlQ = "{d '" & Format(Dat, "yyyy") & "-" & Format(Dat, "MM") & "-" & Format(Dat, "dd") & "'}"
 
         Exit Function
     End Function

@@ -1,7 +1,4 @@
-Imports DevExpress.XtraCharts
 Imports System.Data.SqlClient
-
-Imports DevExpress.XtraCharts.Native
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

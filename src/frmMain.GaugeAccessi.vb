@@ -1,6 +1,3 @@
-Imports System.Data.SqlClient
-Imports DevExpress.XtraCharts
-
 Partial Public Class frmMain
     Inherits Form
 

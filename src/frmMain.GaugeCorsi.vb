@@ -1,8 +1,3 @@
-Imports System.Math
-Imports System.Data.OleDb
-Imports DevExpress.XtraCharts
-Imports DevExpress.XtraGauges.Win.Gauges
-
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

@@ -1,5 +1,3 @@
-Imports DevExpress.XtraCharts
-Imports System.Data.OleDb
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

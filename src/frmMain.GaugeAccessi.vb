@@ -1,10 +1,6 @@
 Partial Public Class frmMain
     Inherits Form
 
-#Region "Variabili private"
-
-#End Region
-
 #Region "Metodi privati"
 
 #Region "Gauges"

@@ -1,9 +1,6 @@
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "Dichiarazioni"
-#End Region
-
 #Region "Statistiche"
 #Region "Corsi"
     ''' <summary>

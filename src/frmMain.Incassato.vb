@@ -1,10 +1,6 @@
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     ''' <summary>
     ''' Resets the monthly view. Gauge N stands for month N, from Gauge1 for January to Gauge12 for
     ''' December. Each one is paired with the Italian month label set right after its block. Every

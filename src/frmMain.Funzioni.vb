@@ -13,7 +13,7 @@ Partial Public Class frmMain
     'Ouput:		NomeHostUtente	Nome della macchina ed utente su macchina
     '*************************************************	
     Public Function AcquisisciHostName(ByVal op) As String
-        Dim NomeHost As String
+        Dim sqlTxt As String
         Dim NomeHostUtente As String
         Dim NomeHostUtente_S As String
         Dim cr As SqlCommand
@@ -30,13 +30,13 @@ Partial Public Class frmMain
             Select Case op
                 'se 0 allora ricava solo il nome della macchina
                 Case 0
-                    NomeHost = "SELECT Host_Name() AS NomeHost"
+                    sqlTxt = "SELECT Host_Name() AS NomeHost"
                     'se 1 allora ricava SOLO il nome macchina e nome utente
                 Case 1
                     ' The login name is appended to the host name with no separator between them.
-                    NomeHost = "SELECT Host_Name()+SUser_SName() AS NomeHost"
+                    sqlTxt = "SELECT Host_Name()+SUser_SName() AS NomeHost"
             End Select
-            cr.CommandText = NomeHost
+            cr.CommandText = sqlTxt
             da.SelectCommand = cr
             dr = da.SelectCommand.ExecuteReader()
             ' The query returns a single row, so the last value read is the only one.

@@ -308,7 +308,7 @@ Partial Public Class frmMain
 
         Dim cmdDTV As SqlCommand = New SqlCommand
 
-        Dim cCorso As String
+        Dim cArea As String
         Dim SelectString As String
 
         Dim dtRDem As SqlDataReader
@@ -333,7 +333,7 @@ Partial Public Class frmMain
             LblTitolo.Visible = True
             LblTitolo.Text = "Riempimento corsi"
 
-            cCorso = CmbAree.SelectedValue.ToString
+            cArea = CmbAree.SelectedValue.ToString
 
             ' These strings are parsed as year-month-day. The loop then visits every day of the
             ' year, 365 or 366 INSERT round trips.
@@ -354,7 +354,7 @@ Partial Public Class frmMain
             ' The parameter is added once, before the loop, and stays on cmdDTV while CommandText
             ' changes. Every later statement on this command can use @Codice_Area. Adding it
             ' inside the loop would repeat the same name.
-            cmdDTV.Parameters.AddWithValue("@Codice_Area", cCorso)
+            cmdDTV.Parameters.AddWithValue("@Codice_Area", cArea)
 
             'carico tabella wTmp_AnalisiGMX per numero clienti massimi in iscrizione
             Do While AChe <= DAl
